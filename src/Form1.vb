@@ -52,7 +52,7 @@ Public Class Form1
     End Sub
     Private Sub SendEmailSmtp()
 
-        Dim client As New SmtpClient("pro.eu.turbo-smtp.com", 25)
+        Dim client As New SmtpClient(My.Settings.SmtpHost, 25)
         client.UseDefaultCredentials = False
         client.Credentials = New System.Net.NetworkCredential("SMTP_USERNAME", "SMTP_PASSWORD")
         client.Timeout = 10000  'Take 10 seconds before launching Exception()
