@@ -21,12 +21,14 @@ Public Class SendTests
     ' Runs email2008.exe from a copy of the build output pointed at 127.0.0.1; returns its exit code.
     Private Function RunProgram(ParamArray args As String()) As Integer
         Dim program = Directory.CreateDirectory(Path.Combine(work, "program")).FullName
-        For Each file In Directory.GetFiles(Path.Combine(Root, "src", "bin", "Debug", "net48"))
-            IO.File.Copy(file, Path.Combine(program, Path.GetFileName(file)))
+        For Each built In Directory.GetFiles(Path.Combine(Root, "src", "bin", "Debug", "net48"))
+            File.Copy(built, Path.Combine(program, Path.GetFileName(built)))
         Next
         Dim config = Path.Combine(program, "email2008.exe.config")
-        IO.File.WriteAllText(config, IO.File.ReadAllText(config).Replace("<value>pro.eu.turbo-smtp.com</value>", "<value>127.0.0.1</value>"))
-        Dim start As New ProcessStartInfo("xvfb-run", {"-a", "mono", Path.Combine(program, "email2008.exe")}.Concat(args))
+        File.WriteAllText(config, File.ReadAllText(config).Replace("<value>pro.eu.turbo-smtp.com</value>", "<value>127.0.0.1</value>"))
+        ' -noreset: Mono opens and closes a first X connection at start; an X server resetting after it
+        ' refuses the next one when the machine is busy.
+        Dim start As New ProcessStartInfo("xvfb-run", {"-a", "-s", "-noreset", "mono", Path.Combine(program, "email2008.exe")}.Concat(args))
         Using run = Process.Start(start)
             Assert.True(run.WaitForExit(60000), "the program did not end by itself")
             Return run.ExitCode
@@ -41,7 +43,7 @@ Public Class SendTests
 
     Private Function Messages() As String()
         If Not Directory.Exists(mail) Then Return {}
-        Return Directory.GetFiles(mail, "*.eml").Select(Function(f) IO.File.ReadAllText(f)).ToArray()
+        Return Directory.GetFiles(mail, "*.eml").Select(Function(f) File.ReadAllText(f)).ToArray()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -53,7 +55,7 @@ Public Class SendTests
     Public Sub SendsEverythingGivenOnTheCommandLine()
         StartRelay()
         Dim note = Path.Combine(work, "note.txt")
-        IO.File.WriteAllText(note, "attached text")
+        File.WriteAllText(note, "attached text")
         Assert.Equal(0, RunProgram("-f", "a@example.test", "-c", "c@example.test", "-t", "b@example.test", "-s", "Two words", "-b", "<b>Hi</b>", "-p", note))
         Dim message = Assert.Single(Messages())
         Assert.Contains("From: a@example.test", message)
