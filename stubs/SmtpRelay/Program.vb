@@ -17,7 +17,9 @@ Module Program
         Dim options = New SmtpServerOptionsBuilder().ServerName("localhost").Endpoint(Sub(e) e.Endpoint(New IPEndPoint(IPAddress.Loopback, 25))).Build()
         Dim services As New SmtpServer.ComponentModel.ServiceProvider()
         services.Add(New FolderStore(folder))
-        Console.WriteLine("Listening on 127.0.0.1:25, saving to " & folder)
+        Dim listeners As New SmtpServer.Net.EndpointListenerFactory()
+        AddHandler listeners.EndpointStarted, Sub(sender, e) Console.WriteLine($"Listening on {e.LocalEndPoint}, saving to {folder}")
+        services.Add(listeners)
         Call New SmtpServer.SmtpServer(options, services).StartAsync(CancellationToken.None).Wait()
     End Sub
 End Module
