@@ -56,18 +56,18 @@ Public Class Form1
         client.UseDefaultCredentials = False
         client.Credentials = New System.Net.NetworkCredential("SMTP_USERNAME", "SMTP_PASSWORD")
         client.Timeout = 10000  'Take 10 seconds before launching Exception()
-        Dim message As New MailMessage(fromAddress, toAddress)
-        If copyFrom <> "" Then
-            message.CC.Add(copyFrom)
-        End If
-        message.Subject = subject
-        message.Body = body
-        message.IsBodyHtml = True
-        If imagePath <> "" Then
-            message.Attachments.Add(New Attachment(imagePath))
-        End If
-
         Try
+            Dim message As New MailMessage(fromAddress, toAddress)
+            If copyFrom <> "" Then
+                message.CC.Add(copyFrom)
+            End If
+            message.Subject = subject
+            message.Body = body
+            message.IsBodyHtml = True
+            If imagePath <> "" Then
+                message.Attachments.Add(New Attachment(imagePath))
+            End If
+
             client.Send(message)
             Me.lblResult.Text = "Email sent SUCCESSFULLY."
         Catch ex As Exception

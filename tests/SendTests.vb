@@ -22,7 +22,7 @@ Public Class SendTests
     Private Function RunProgram(ParamArray args As String()) As Integer
         Dim program = Directory.CreateDirectory(Path.Combine(work, "program")).FullName
         For Each built In Directory.GetFiles(Path.Combine(Root, "src", "bin", "Debug", "net48"))
-            File.Copy(built, Path.Combine(program, Path.GetFileName(built)))
+            File.Copy(built, Path.Combine(program, Path.GetFileName(built)), True)
         Next
         Dim config = Path.Combine(program, "email2008.exe.config")
         File.WriteAllText(config, File.ReadAllText(config).Replace("<value>pro.eu.turbo-smtp.com</value>", "<value>127.0.0.1</value>"))
@@ -87,5 +87,9 @@ Public Class SendTests
     Public Sub EndsByItselfWhenTheRelayIsDown()
         Assert.Equal(0, RunProgram("-f", "a@example.test", "-t", "b@example.test", "-s", "Hi", "-b", "Hello"))
         Assert.Empty(Messages())
+        ' A missing attachment is an error shown like any other: the window stays until its 4 s timer ends.
+        Dim clock = Stopwatch.StartNew()
+        Assert.Equal(0, RunProgram("-f", "a@example.test", "-t", "b@example.test", "-s", "Hi", "-b", "Hello", "-p", Path.Combine(work, "missing.txt")))
+        Assert.True(clock.ElapsedMilliseconds >= 4000, "the program ended without showing its result")
     End Sub
 End Class
