@@ -6,7 +6,7 @@ Public Class Form1
     Private Const HWND_TOPMOST = -1
     Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Long, ByVal hWndInsertAfter As Long, ByVal x As Long, ByVal y As Long, ByVal cx As Long, ByVal cy As Long, ByVal wFlags As Long) As Long
     Dim fromAddress As String = ""
-    Dim copyFrom As String = ""
+    Dim ccAddress As String = ""
     Dim toAddress As String = ""
     Dim subject As String = ""
     Dim body As String = ""
@@ -33,7 +33,7 @@ Public Class Form1
                 Case "f"
                     fromAddress = valor
                 Case "c"
-                    copyFrom = valor
+                    ccAddress = valor
                 Case "t"
                     toAddress = valor
                 Case "s"
@@ -58,8 +58,8 @@ Public Class Form1
         client.Timeout = 10000  'Take 10 seconds before launching Exception()
         Try
             Dim message As New MailMessage(fromAddress, toAddress)
-            If copyFrom <> "" Then
-                message.CC.Add(copyFrom)
+            If ccAddress <> "" Then
+                message.CC.Add(ccAddress)
             End If
             message.Subject = subject
             message.Body = body
