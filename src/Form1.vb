@@ -83,13 +83,13 @@ Public Class Form1
     ''' "x -s Hi".
     ''' </summary>
     Private Function parse(ByRef cadena As String, ByVal c As String) As Object
-        Dim contador As Integer
+        Dim longitud As Integer
         Dim separador As Integer
         separador = InStr(cadena, c) 'buscamos el primer delimitador
-        contador = Len(c)
+        longitud = Len(c)
         If separador > 0 Then 'encontrado!!
             parse = Microsoft.VisualBasic.Left(cadena, separador - 1) 'parte izq
-            cadena = Microsoft.VisualBasic.Mid(cadena, separador + contador) 'right
+            cadena = Microsoft.VisualBasic.Mid(cadena, separador + longitud) 'right
         Else 'no aparece, devolvemos la cadena entera
             parse = cadena
             cadena = ""
